@@ -73,6 +73,13 @@
     Public DebugChartCache As Boolean
 
     ''' <summary>
+    ''' Leaves every field at its type default: Nothing for strings and the array, 0 for numbers,
+    ''' False for flags, and 0 for DSN_DatabaseType.
+    ''' </summary>
+    Public Sub New() 'warning: this constructor must not be used it simply creates an empty entry for the management server
+    End Sub 'NEW
+End Class
+    ''' <summary>
     ''' Members start at 1, so a DSN_DatabaseType that was never assigned keeps the value 0, which
     ''' matches no member.
     ''' </summary>
@@ -83,10 +90,3 @@
         Access = 4
         Oracle = 5
     End Enum
-    ''' <summary>
-    ''' Leaves every field at its type default: Nothing for strings and the array, 0 for numbers,
-    ''' False for flags, and 0 for DSN_DatabaseType.
-    ''' </summary>
-    Public Sub New() 'warning: this constructor must not be used it simply creates an empty entry for the management server
-    End Sub 'NEW
-End Class
