@@ -204,11 +204,14 @@ Module Module1
                                 ' The oldest timestamp is read again on every pass, so each pass
                                 ' removes only the slice that starts at the current oldest record.
                                 ' The loop ends once that record is no more than RetentionDays
-                                ' old. Example: with RetentionDays 420 and the oldest record 425
-                                ' days old, day slices need about 5 passes.
+                                ' old, or once the table is empty (the reader then answers
+                                ' Date.MinValue, the "no data" value checked above). Example: with
+                                ' RetentionDays 420 and the oldest record 425 days old, day slices
+                                ' need about 5 passes.
                                 Do Until DateDiff(DateInterval.Day, getFirstAvailabilityData_Date, CurrentDate) <= RetentionDays
                                     Dim deleted As Task(Of Integer)
                                     ISDStderformance_Date = getFirstAvailabilityData_Date()
+                                    If ISDStderformance_Date = Nothing Then Exit Do
                                     ' A new stopwatch is started for each slice, so the time
                                     ' printed covers one delete call, not the whole table.
                                     swb = Stopwatch.StartNew
@@ -236,6 +239,7 @@ Module Module1
                             If DateDiff(DateInterval.Day, getFirstCPUData_Date, CurrentDate) > RetentionDays Then
                                 Do Until DateDiff(DateInterval.Day, getFirstCPUData_Date, CurrentDate) <= RetentionDays
                                     CpuPerformance_Date = getFirstCPUData_Date()
+                                    If CpuPerformance_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, CpuPerformance_Date, CurrentDate)
                                     Dim deleted As Integer = 0
@@ -253,6 +257,7 @@ Module Module1
                                 Do Until DateDiff(DateInterval.Day, getFirstMemoryData_Date, CurrentDate) <= RetentionDays
                                     Dim deleted As Task(Of Integer)
                                     MemoryPerformance_Date = getFirstMemoryData_Date()
+                                    If MemoryPerformance_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, MemoryPerformance_Date, CurrentDate)
                                     deleted = DeleteMemoryData_ByDatetime(MemoryPerformance_Date, MemoryPerformance_Date.AddDays(1))
@@ -268,6 +273,7 @@ Module Module1
                             If DateDiff(DateInterval.Day, getFirstVirtualMemoryData_Date, CurrentDate) > RetentionDays Then
                                 Do Until DateDiff(DateInterval.Day, getFirstVirtualMemoryData_Date, CurrentDate) <= RetentionDays
                                     VirtualMemoryPerformance_Date = getFirstVirtualMemoryData_Date()
+                                    If VirtualMemoryPerformance_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, VirtualMemoryPerformance_Date, CurrentDate)
                                     Dim deleted As Integer = 0
@@ -283,6 +289,7 @@ Module Module1
                             If DateDiff(DateInterval.Day, getFirstStoragePerfData_Date, CurrentDate) > RetentionDays Then
                                 Do Until DateDiff(DateInterval.Day, getFirstStoragePerfData_Date, CurrentDate) <= RetentionDays
                                     StoragePerfData_Date = getFirstStoragePerfData_Date()
+                                    If StoragePerfData_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, StoragePerfData_Date, CurrentDate)
                                     Dim deleted As Integer = 0
@@ -305,6 +312,7 @@ Module Module1
                                 Do Until DateDiff(DateInterval.Day, getFirstProcessPerfData_Date, CurrentDate) <= RetentionDays
                                     Dim deleted As Task(Of Integer)
                                     ProcessPerfData_Date = getFirstProcessPerfData_Date()
+                                    If ProcessPerfData_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, ProcessPerfData_Date, CurrentDate)
                                     Console.Write("Deleting from " & ProcessPerfData_Date & " to " & ProcessPerfData_Date.AddHours(1) & " ")
@@ -325,6 +333,7 @@ Module Module1
                             If DateDiff(DateInterval.Day, getFirstServicePerfData_Date, CurrentDate) > RetentionDays Then
                                 Do Until DateDiff(DateInterval.Day, getFirstServicePerfData_Date, CurrentDate) <= RetentionDays
                                     ServicePerfData_Date = getFirstServicePerfData_Date()
+                                    If ServicePerfData_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, ServicePerfData_Date, CurrentDate)
                                     Dim deleted As Integer = 0
@@ -340,6 +349,7 @@ Module Module1
                             If DateDiff(DateInterval.Day, getFirstNetworkInterfacePerfData_Date, CurrentDate) > RetentionDays Then
                                 Do Until DateDiff(DateInterval.Day, getFirstNetworkInterfacePerfData_Date, CurrentDate) <= RetentionDays
                                     NetworkpPerformance_Date = getFirstNetworkInterfacePerfData_Date()
+                                    If NetworkpPerformance_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, NetworkpPerformance_Date, CurrentDate)
                                     Dim deleted As Integer = 0
@@ -358,6 +368,7 @@ Module Module1
                             If DateDiff(DateInterval.Day, getFirstMonitorPerfData_Date, CurrentDate) > RetentionDays Then
                                 Do Until DateDiff(DateInterval.Day, getFirstMonitorPerfData_Date, CurrentDate) <= RetentionDays
                                     MonitorPerformance_Date = getFirstMonitorPerfData_Date()
+                                    If MonitorPerformance_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, MonitorPerformance_Date, CurrentDate)
                                     Dim deleted As Integer = 0
@@ -376,6 +387,7 @@ Module Module1
                                 Do Until DateDiff(DateInterval.Day, getFirstEventsData_Date, CurrentDate) <= RetentionDays
                                     Dim deleted As Task(Of Integer)
                                     EventsData_Date = getFirstEventsData_Date()
+                                    If EventsData_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, EventsData_Date, CurrentDate)
                                     Console.Write("Deleting from " & EventsData_Date & " to " & EventsData_Date.AddHours(1) & " ")
@@ -393,6 +405,7 @@ Module Module1
                             If DateDiff(DateInterval.Day, getFirstSrcDstData_Date, CurrentDate) > RetentionDays Then
                                 Do Until DateDiff(DateInterval.Day, getFirstSrcDstData_Date, CurrentDate) <= RetentionDays
                                     SrcDstData_Date = getFirstSrcDstData_Date()
+                                    If SrcDstData_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, SrcDstData_Date, CurrentDate)
                                     Dim deleted As Integer = 0
@@ -410,6 +423,7 @@ Module Module1
                             If DateDiff(DateInterval.Day, getFirstSrcDstForensicsData_Date, CurrentDate) > RetentionDays Then
                                 Do Until DateDiff(DateInterval.Day, getFirstSrcDstForensicsData_Date, CurrentDate) <= RetentionDays
                                     SrcDstForensicsData_Date = getFirstSrcDstForensicsData_Date()
+                                    If SrcDstForensicsData_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
                                     days = DateDiff(DateInterval.Day, SrcDstForensicsData_Date, CurrentDate)
                                     Dim deleted As Integer = 0
