@@ -20,6 +20,7 @@ Imports RedfishClasses.API
     Public ReportToken As String
     Public ReportGuid As String
     Public ReportFolder As String
+    Public ConfigurationFile As String
 
     Public EnableChart As Boolean
     Public EnableTable As Boolean
@@ -438,7 +439,7 @@ End Class
             For i = 0 To ReportArray.Count - 1
 
                 NewDimension(0, i) = ReportArray.Item(i).devicetype
-                NewDimension(1, i) = ReportArray.Item(i).description
+                NewDimension(1, i) = ReportArray.Item(i).ReportDescription
                 NewDimension(2, i) = ReportArray.Item(i).configurationfile
             Next
         Else

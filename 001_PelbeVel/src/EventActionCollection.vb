@@ -38,7 +38,7 @@ Public Class EventActionCollection
             Dim pos As Integer
             pos = Find(EventTag)
             If pos <> -1 Then
-                Return CType(EventArray.Item(pos).Enabled, Boolean)
+                Return CType(EventArray.Item(pos).EventEnabled, Boolean)
             End If
         End Get
         Set(ByVal value As Boolean)

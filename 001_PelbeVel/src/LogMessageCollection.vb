@@ -90,15 +90,14 @@ Imports System.Collections
         Try
             Dim v(1, 0) As String
             Dim sortedlist As New SortedList
-            Dim idx As IDictionaryEnumerator = LogMessageArray.GetEnumerator()
-            While idx.MoveNext()
-                If InStr(CType(idx.Key, String), devicetype) Then
+            For idx As Integer = 0 To LogMessageArray.Count - 1
+                If InStr(CType(LogMessageArray.Item(idx).message, String), devicetype) Then
                     tmplogmessage = New logMessagesClass
-                    tmplogmessage.message = CType(LogMessageArray.Item(CInt(idx.Key)).message, String)
-                    tmplogmessage.shortdescription = CType(LogMessageArray.Item(CInt(idx.Key)).shortdescription, String)
-                    sortedlist.Add(LogMessageArray.Item(CInt(idx.Key)).message, tmplogmessage)
+                    tmplogmessage.message = CType(LogMessageArray.Item(idx).message, String)
+                    tmplogmessage.shortdescription = CType(LogMessageArray.Item(idx).shortdescription, String)
+                    sortedlist.Add(LogMessageArray.Item(idx).message, tmplogmessage)
                 End If
-            End While
+            Next
             Return sortedlist
         Catch ex As Exception
             Return Nothing

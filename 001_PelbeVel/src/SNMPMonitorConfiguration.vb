@@ -444,7 +444,7 @@ Public Class SnmpMonitorList
     End Function
 
     Public Function IndexOf(item As SNMPMonitorConfiguration) As Integer Implements IList(Of SNMPMonitorConfiguration).IndexOf
-
+        Return SNMPMonitorArray.IndexOf(item)
     End Function
 
     Public Sub Insert(index As Integer, item As SNMPMonitorConfiguration) Implements IList(Of SNMPMonitorConfiguration).Insert

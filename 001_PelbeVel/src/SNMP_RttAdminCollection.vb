@@ -52,7 +52,16 @@
 
         End Get
         Set(ByVal value As Integer)
+            Dim Record As Integer
+            Dim Rec As SNMP_rttMonCtrlAdminTable
 
+            For Each Rec In EventArray
+                If Rec.rttMonCtrlAdminIndex = CtrlIndex Then
+                    EventArray.Item(Record).rttMonCtrlAdminIndex = value
+                    Exit Property
+                End If
+                Record += 1
+            Next
         End Set
     End Property
 

@@ -304,6 +304,7 @@ End Class
     Public DeviceGroup As Integer
     Public NetworkAgentID As String
     Public Description As String
+    Public ConfigurationFile As String
     Public Note As String
     Public Status As Integer
     Public isFirewall As Boolean

@@ -229,7 +229,7 @@ Public Module mdSyslogFunctions
             OldOctets = Octets
         ElseIf Octets < OldOctets Then
             ' 1. Calculate byte diff of Octets and OldOctets
-            Dim Bytes As UInt32 = Octets + (UInt32.MaxValue - OldOctets)
+            Dim Bytes As UInt32 = Octets + (UInt32.MaxValue - OldOctets) + 1UI
             ' 2. Convert into bits
             Dim oBits As Int64 = (Bytes * 8)
             ' 3. Calculate bits per sec

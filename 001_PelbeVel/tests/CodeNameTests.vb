@@ -23,4 +23,19 @@ Public Class CodeNameTests
         Assert.Equal(7, CInt(SeverityTypes.SyslogDebug))
     End Sub
 
+    <Fact>
+    Public Sub CodesToNames()
+        Assert.Equal("CPUMONITOR", MonTypeToEventTag(MonitorType.CPU))
+        Assert.Equal("REDFISHSYSTEMSSTORAGEDRIVEHEALTHSTATUS", MonTypeToEventTag(MonitorType.RedfishSystemStorageDriveHealthStatusMon))
+        Assert.Equal(MonitorType.HTTPMon, MonitorTypeFromInt(CInt(MonitorType.HTTPMon)))
+        Assert.Equal(MonitorAgentType.None, MonitorAgentTypeFromInt(0))
+        Assert.Equal("Access(Denied)", WMIWindowsServiceReturnCode(2))
+        Assert.Null(WMIWindowsServiceReturnCode(25))
+        Assert.Equal("fiberShortWave", SNMP_ifFibreType_TpStr(5))
+        Assert.Equal("Unknown Type", SNMP_ifFibreType_TpStr(7))
+        Assert.Equal("down", SNMP_IfAdminStatus_ToStr(2))
+        Assert.Equal("No status", SNMP_IfAdminStatus_ToStr(4))
+        Assert.Equal("lowerLayerDown", SNMP_IfOperStatus_ToStr(7))
+    End Sub
+
 End Class
