@@ -34,6 +34,24 @@ Public Class SettingsFileTests
     End Sub
 
     <Fact>
+    Public Sub ServerConfigurationReadsBackFromItsFile()
+        Dim file As String = Path.GetTempFileName()
+        Dim serializer As New XmlSerializer(GetType(ServerConfigurationClass))
+        Using target As New FileStream(file, FileMode.Create)
+            serializer.Serialize(target, New ServerConfigurationClass With {.DSN_Name = "127.0.0.1,1433", .DSN_Username = "evtelin",
+                .DSN_Password = "pw", .DSN_DatabaseName = "evtelin", .DSN_DatabaseType = DatabaseType.MSSQL, .SysTimeStorageMessages = {30L, 90L}})
+        End Using
+        Dim conf As ServerConfigurationClass
+        Using source As New FileStream(file, FileMode.Open, FileAccess.Read, FileShare.Read)
+            conf = CType(serializer.Deserialize(source), ServerConfigurationClass)
+        End Using
+        Assert.Equal("127.0.0.1,1433", conf.DSN_Name)
+        Assert.Equal("pw", conf.DSN_Password)
+        Assert.Equal(DatabaseType.MSSQL, conf.DSN_DatabaseType)
+        Assert.Equal({30L, 90L}, conf.SysTimeStorageMessages)
+    End Sub
+
+    <Fact>
     Public Sub NewDeviceSettingsSurvivesXml()
         Dim back = RoundTrip(New DeviceSettings With {.IPAddress = "10.0.0.1", .HostName = "fw1"})
         Assert.Equal("10.0.0.1", back.IPAddress)
