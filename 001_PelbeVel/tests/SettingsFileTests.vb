@@ -45,6 +45,7 @@ Public Class SettingsFileTests
         Using source As New FileStream(file, FileMode.Open, FileAccess.Read, FileShare.Read)
             conf = CType(serializer.Deserialize(source), ServerConfigurationClass)
         End Using
+        IO.File.Delete(file)
         Assert.Equal("127.0.0.1,1433", conf.DSN_Name)
         Assert.Equal("pw", conf.DSN_Password)
         Assert.Equal(DatabaseType.MSSQL, conf.DSN_DatabaseType)

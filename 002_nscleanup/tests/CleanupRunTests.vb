@@ -32,7 +32,7 @@ Public Class CleanupRunTests
 
     <Fact>
     Public Sub BadArgumentsOrConfigurationEndTheRun()
-        Dim folder = StandInFixture.NewFolder()
+        Dim folder = Server.NewFolder()
         Assert.Contains("Missing Commandline args", StandInFixture.RunCleanup("", folder, "b", "c"))
         Assert.Contains("Configuration File does not Exist, exiting", StandInFixture.RunCleanup("", folder))
         File.WriteAllText(Path.Combine(folder, "serverconfiguration.cfg"), "not xml")

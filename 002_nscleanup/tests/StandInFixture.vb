@@ -12,7 +12,7 @@ Public Class StandInFixture
     Implements IDisposable
 
     Public Shared ReadOnly Tables As String() = {"availability", "cpuperf", "memperf", "virtualmemperf", "storageperf", "processperf", "serviceperf", "snmpinterfacetraffic", "snmpdata", "srcdststats", "srcdstforensics", "events"}
-    Public ReadOnly DataFolder As String = NewFolder()
+    Public ReadOnly DataFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
     Public ReadOnly Port As Integer
     Private ReadOnly StandIn As Process
 
@@ -26,8 +26,8 @@ Public Class StandInFixture
         StandIn.StandardOutput.ReadLine()
     End Sub
 
-    Public Shared Function NewFolder() As String
-        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    Public Function NewFolder() As String
+        Return Directory.CreateDirectory(Path.Combine(DataFolder, Path.GetRandomFileName())).FullName
     End Function
 
     Public Shared Function Bin(name As String) As String
@@ -117,6 +117,8 @@ Public Class StandInFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         StandIn.Kill()
+        StandIn.WaitForExit()
         StandIn.Dispose()
+        Directory.Delete(DataFolder, True)
     End Sub
 End Class
