@@ -199,11 +199,12 @@ End Class
     Function Find(ByVal Device As String) As Integer
         Dim D As New AlertViewSettings
         Dim i As Long
-        For i = 0 To AlertViewArray.Count
+        For i = 0 To AlertViewArray.Count - 1
             If CType(AlertViewArray.Item(i), AlertViewSettings).ID = Device Then
                 Return i
             End If
         Next
+        Return -1
     End Function
 
 End Class

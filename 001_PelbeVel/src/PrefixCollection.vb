@@ -31,12 +31,11 @@ Imports System.Collections
         End Get
     End Property
     ''' <summary>
-    ''' The duplicate check uses Filter.Prefix, but the entry is stored under Key. If Key is already
-    ''' present, Hashtable.Add throws and 0 is returned.
+    ''' Stores Filter under Key. A Key already present is ignored, and Count is returned unchanged.
     ''' </summary>
     Function Add(ByVal Key As Object, ByVal Filter As PrefixFilter) As Integer
         Try
-            If Not PrefixArray.ContainsKey(Filter.Prefix) Then
+            If Not PrefixArray.ContainsKey(Key) Then
                 PrefixArray.Add(Key, Filter)
             End If
 

@@ -328,7 +328,7 @@ End Class
     Public cdpCacheDevicePort As String
     Public cdpCachePlatform As String
     Public cdpCacheCapabilities As String
-    Public cdpCacheVTPMgmtDomain As Runtime.Serialization.StreamingContext
+    Public cdpCacheVTPMgmtDomain As String
 End Class
 <Serializable()> Public Class SNMP_BridgeTable
     Public ID As String

@@ -56,13 +56,13 @@ Imports System.Collections
     End Function
 
     ''' <summary>
-    ''' ArrayList.Remove removes the first element equal to the argument, not a position. With no
-    ''' match the list is unchanged and the current count is returned.
+    ''' Removes the entry at the position Index holds as text and returns the new count. Text that
+    ''' is not a position, or one outside the list, throws inside the Try and yields 0.
     ''' </summary>
     Public Function Remove(ByVal Index As String) As Integer
         Try
 
-            EventArray.Remove(Index)
+            EventArray.RemoveAt(CInt(Index))
             Return EventArray.Count
         Catch ex As Exception
         End Try

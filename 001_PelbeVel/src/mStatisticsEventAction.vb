@@ -36,11 +36,11 @@ Imports System.Collections
     Public ManualSeverity As Integer
 
     ''' <summary>
-    ''' AlertID becomes "0", which is not Nothing. Later matches in CheckEvent therefore return
-    ''' HasAlertID with "0" instead of CreateAlert.
+    ''' AlertID becomes Nothing, so the next match in CheckEvent asks for a new alert with
+    ''' CreateAlert.
     ''' </summary>
     Public Sub ResetAlertIDAndCounter()
-        Me.AlertID = CStr(0)
+        Me.AlertID = Nothing
         Me.AlertCounts = 0
     End Sub
 
@@ -72,8 +72,8 @@ Imports System.Collections
         Dim i As Integer
         mEventCount += 1 'this is the same as getting a message
         mLastEvent = inDate
-        ' An unset DateTime equals Nothing, so this holds only before the first event. mFirstEvent
-        ' is never cleared here, so later windows are measured from the first event seen.
+        ' An unset DateTime equals Nothing, so this holds for the first event of each window.
+        ' mFirstEvent is cleared with the count once EventCounts is reached.
         If mFirstEvent = Nothing Then
 
             'this is our first event
@@ -125,10 +125,10 @@ Imports System.Collections
 
         ElseIf EventCounts = mEventCount Then
             'possibly combine events and report it
-            If DateDiff(DateInterval.Second, inDate, mFirstEvent) <= EventTimeMinutes Then
-                ' Reached only when mEventCount equals EventCounts and DateDiff in seconds from
-                ' inDate back to mFirstEvent is at most EventTimeMinutes. For example, first event
-                ' 10:00:00 and inDate 10:02:00 give -120, which passes.
+            If DateDiff(DateInterval.Second, mFirstEvent, inDate) <= EventTimeMinutes * 60 Then
+                ' Reached only when mEventCount equals EventCounts and inDate is at most
+                ' EventTimeMinutes after mFirstEvent. For example, first event 10:00:00 and
+                ' EventTimeMinutes 1 let an inDate up to 10:01:00 pass.
                 Dim tmppolicyresponse As New LogMessageEventReturn
                 tmppolicyresponse.Status = True
                 tmppolicyresponse.EventID = EventID
@@ -138,6 +138,7 @@ Imports System.Collections
                 tmppolicyresponse.FilterEventStatus = False
                 'we are returning true
                 mEventCount = 0
+                mFirstEvent = Nothing
                 If AlertEnabled = True Then
                     If Me.AlertID = Nothing Then
 
@@ -158,7 +159,9 @@ Imports System.Collections
                 Return tmppolicyresponse
             Else
 
-                ' mEventCount is not reset here, so the next call moves it past EventCounts.
+                ' The events came too far apart: the count and the window start again.
+                mEventCount = 0
+                mFirstEvent = Nothing
                 Dim tmppolicyresponse As New LogMessageEventReturn
                 tmppolicyresponse.Status = False
                 Return tmppolicyresponse

@@ -1980,7 +1980,7 @@ Public Module mdSyslogFunctions
             AES.Key = hash
             AES.Mode = CipherMode.ECB
             Dim DESEncrypter As ICryptoTransform = AES.CreateEncryptor
-            Dim Buffer As Byte() = ASCIIEncoding.ASCII.GetBytes(input)
+            Dim Buffer As Byte() = Encoding.UTF8.GetBytes(input)
             AES_Encrypt = Convert.ToBase64String(DESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
         Catch
             Return Nothing
@@ -1999,7 +1999,7 @@ Public Module mdSyslogFunctions
             AES.Mode = Security.Cryptography.CipherMode.ECB
             Dim DESDecrypter As System.Security.Cryptography.ICryptoTransform = AES.CreateDecryptor
             Dim Buffer As Byte() = Convert.FromBase64String(input)
-            AES_Decrypt = System.Text.ASCIIEncoding.ASCII.GetString(DESDecrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            AES_Decrypt = System.Text.Encoding.UTF8.GetString(DESDecrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
         Catch
             Return Nothing
         End Try
@@ -2051,10 +2051,16 @@ Public Module mdSyslogFunctions
         End Try
     End Function
 
+    ' One generator for all calls: a new one each call is seeded from the clock, so calls close
+    ' together would get the same number.
+    Private ReadOnly RandomGenerator As New Random()
+
     Public Function getRandomInt(ByVal Low As Integer, ByVal High As Integer) As Integer
         Try
-            Dim random As New Random()
-            Dim randomNumber As Int32 = random.Next(Low, High)
+            Dim randomNumber As Int32
+            SyncLock RandomGenerator
+                randomNumber = RandomGenerator.Next(Low, High)
+            End SyncLock
             Return randomNumber
         Catch ex As Exception
             Return 0
@@ -2229,7 +2235,7 @@ Public Module mdSyslogFunctions
                 Case MonitorType.POP3Mon
                     Return "POP3MONITOR"
                 Case MonitorType.SMTPMon
-                    Return "SNMPMONITOR"
+                    Return "SMTPMONITOR"
                 Case MonitorType.UDPMon
                     Return "UDPMONITOR"
                 Case MonitorType.PagefileMemory

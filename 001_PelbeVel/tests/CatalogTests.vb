@@ -45,6 +45,8 @@ Public Class CatalogTests
         Dim list = CType(stats.getList(), String(,))
         Assert.Equal({"SCAN", "1", "20", "0", "S1"}, Enumerable.Range(0, 5).Select(Function(r) list(r, 0)))
         Assert.Equal("SCAN", stats(0).LogMessageName)
+        Assert.Equal(0, stats.Remove("0"))
+        Assert.Equal(0, stats.Count)
 
         Dim messages As New LogMessageCollection
         messages.Add(New logMessagesClass With {.message = "%ASA-4-106023", .shortdescription = "deny"})

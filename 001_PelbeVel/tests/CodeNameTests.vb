@@ -26,6 +26,7 @@ Public Class CodeNameTests
     <Fact>
     Public Sub CodesToNames()
         Assert.Equal("CPUMONITOR", MonTypeToEventTag(MonitorType.CPU))
+        Assert.Equal("SMTPMONITOR", MonTypeToEventTag(MonitorType.SMTPMon))
         Assert.Equal("REDFISHSYSTEMSSTORAGEDRIVEHEALTHSTATUS", MonTypeToEventTag(MonitorType.RedfishSystemStorageDriveHealthStatusMon))
         Assert.Equal(MonitorType.HTTPMon, MonitorTypeFromInt(CInt(MonitorType.HTTPMon)))
         Assert.Equal(MonitorAgentType.None, MonitorAgentTypeFromInt(0))

@@ -81,6 +81,7 @@ Public Class ConversionTests
         Dim sealed As String = AES_Encrypt("s3cret!", "pass")
         Assert.NotEqual("s3cret!", sealed)
         Assert.Equal("s3cret!", AES_Decrypt(sealed, "pass"))
+        Assert.Equal("blåbær Ø", AES_Decrypt(AES_Encrypt("blåbær Ø", "pass"), "pass"))
         Assert.Equal("hello", Base64Decode("aGVsbG8="))
         Assert.Equal("", Base64Decode("ICA="))
         Assert.Equal(3, ConvertPasswordToSecureString("abc").Length)

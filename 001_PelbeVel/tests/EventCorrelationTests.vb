@@ -27,9 +27,14 @@ Public Class EventCorrelationTests
         Assert.Equal("A1", reply.AlertID)
         Assert.Equal(2, reply.AlertCounts)
 
+        ' After a reset the next report asks for a new alert again.
         action.ResetAlertIDAndCounter()
-        Assert.Equal("0", action.AlertID)
-        Assert.Equal(0, action.AlertCounts)
+        action.CheckEvent(First.AddSeconds(60), "link down")
+        action.CheckEvent(First.AddSeconds(70), "link down")
+        reply = action.CheckEvent(First.AddSeconds(80), "link down")
+        Assert.True(reply.CreateAlert)
+        Assert.False(reply.HasAlertID)
+        Assert.Equal(1, reply.AlertCounts)
     End Sub
 
     <Fact>
@@ -54,10 +59,11 @@ Public Class EventCorrelationTests
     Public Sub ThresholdOutsideTheWindowIsNotReported()
         Dim action As New mStatisticsEventAction With {.EventCounts = 2, .EventTimeMinutes = 60}
         Assert.Null(action.CheckEvent(First, "x"))
-        ' The second event is dated 61 seconds before the first, outside EventTimeMinutes.
-        Assert.False(action.CheckEvent(First.AddSeconds(-61), "x").Status)
-        ' The count was not reset, so the next event is past EventCounts and gets Nothing.
-        Assert.Null(action.CheckEvent(First, "x"))
+        ' The second event comes 61 minutes after the first, outside EventTimeMinutes.
+        Assert.False(action.CheckEvent(First.AddMinutes(61), "x").Status)
+        ' The count and the window start again, so two events close together are reported.
+        Assert.Null(action.CheckEvent(First.AddMinutes(62), "x"))
+        Assert.True(action.CheckEvent(First.AddMinutes(63), "x").Status)
     End Sub
 
 End Class

@@ -128,10 +128,12 @@ Public Class RegistryTests
         dashboards.Save(New DashBoardPanelObject With {.ID = "x"})
         Assert.Equal(0, dashboards.Count)
         Assert.False(dashboards.Remove("x"))
-        ' Find's loop runs one past the end, so an unknown alert view throws.
+        ' An unknown alert view is not found, in an empty collection too.
         Dim views As New AlertViewCollection
+        Assert.Equal(-1, views.Find("2"))
         views.Add(New AlertViewSettings With {.ID = 1})
-        Assert.Throws(Of ArgumentOutOfRangeException)(Function() views.Find("2"))
+        Assert.Equal(-1, views.Find("2"))
+        Assert.Equal(0, views.Find("1"))
         ' Unknown keys and bad positions.
         Dim types As New mDeviceTypesCollection
         Dim monitors As New SNMPMonitorCollection
