@@ -164,9 +164,8 @@ Module Module1
                         Console.WriteLine("")
                         Console.WriteLine("")
 
-                        ' The prompt repeats until selectRetentionPeriod accepts a value, so there
-                        ' is no way to leave here except by entering a valid number or ending the
-                        ' process.
+                        ' The prompt repeats until selectRetentionPeriod accepts a value, or until
+                        ' the input ends, which ends the run.
                         Do While selectRetentionPeriod() = False
 
                             Console.WriteLine("")
@@ -471,8 +470,14 @@ Module Module1
             Dim retret As Boolean
             Console.Write("Select retention period, current is period " & RetentionDays & " days. : ")
             r = Console.ReadLine()
-            ' An empty line, or a null from a closed input stream, counts as a rejected entry
-            ' rather than keeping the current value.
+            ' A null means the input stream has ended, so no entry can come and the run ends
+            ' before anything is deleted.
+            If r Is Nothing Then
+                Console.WriteLine("")
+                Console.WriteLine("No input, quitting nscleanup")
+                End
+            End If
+            ' An empty line counts as a rejected entry rather than keeping the current value.
             If Not String.IsNullOrEmpty(r) Then
                 ' The lower bound enforced here is 30 days. Example: "45" sets RetentionDays to 45
                 ' and returns True, while "29" returns False. Text that is not a number makes CInt

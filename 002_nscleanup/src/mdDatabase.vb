@@ -671,7 +671,7 @@ Module mdDatabase
                             If Not IsDBNull(LastRow.Item(0)) Then
                                 LastUpdate = LastRow.Item(0)
                                 If LastUpdate > 0 Then
-                                    Return 0
+                                    Return LastUpdate
                                 End If
                             End If
                         End If
@@ -925,10 +925,10 @@ Module mdDatabase
                 Using conn As SqlClient.SqlConnection = New SqlClient.SqlConnection(ConnectionString)
                     conn.Open()
                     Using command As SqlClient.SqlCommand = New SqlClient.SqlCommand(SQLString, conn)
-                        ' No CommandTimeout is set on this command, so the SqlCommand default of
-                        ' 30 seconds applies. Most other range deletes in this module wait without
-                        ' limit. The result is the number of rows removed: 0 when nothing matched,
-                        ' -1 on any failure.
+                        ' 0 means no time limit, as for the other range deletes in this module. The
+                        ' result is the number of rows removed: 0 when nothing matched, -1 on any
+                        ' failure.
+                        command.CommandTimeout = 0
                         Rows_Deleted = command.ExecuteNonQuery()
                     End Using
                 End Using
@@ -1147,8 +1147,9 @@ Module mdDatabase
                     If Not String.IsNullOrEmpty(Device) Then
                         Using command As SqlClient.SqlCommand = New SqlClient.SqlCommand(SQLString, conn)
                             ' The affected-row count is ignored, so True means only that the
-                            ' statement ran, even if it matched no rows. The 30-second default
-                            ' timeout applies.
+                            ' statement ran, even if it matched no rows. It runs without a time
+                            ' limit, as the range deletes do.
+                            command.CommandTimeout = 0
                             command.ExecuteNonQuery()
                         End Using
                     Else
@@ -1161,7 +1162,7 @@ Module mdDatabase
                 Return False
             End Try
         Catch ex As Exception
-
+            Return False
         End Try
     End Function
 
@@ -1177,6 +1178,7 @@ Module mdDatabase
                     conn.Open()
                     If Not String.IsNullOrEmpty(Device) Then
                         Using command As SqlClient.SqlCommand = New SqlClient.SqlCommand(SQLString, conn)
+                            command.CommandTimeout = 0
                             command.ExecuteNonQuery()
                         End Using
                     Else
@@ -1189,7 +1191,7 @@ Module mdDatabase
                 Return False
             End Try
         Catch ex As Exception
-
+            Return False
         End Try
     End Function
 
@@ -1209,8 +1211,8 @@ Module mdDatabase
                     ' pool only after the delete finishes.
                     conn.Open()
                     Using command As SqlClient.SqlCommand = New SqlClient.SqlCommand(SQLString, conn)
-                        ' No CommandTimeout is set here, so the 30-second SqlCommand default
-                        ' applies. The other asynchronous deletes wait without limit.
+                        ' 0 means no time limit, as for the other asynchronous deletes.
+                        command.CommandTimeout = 0
                         Rows_Deleted = Await command.ExecuteNonQueryAsync
                     End Using
                 End Using
