@@ -52,14 +52,14 @@ Module Module1
 
                         'Run Data Retention Cleanup Routine
                         Dim CurrentDate As DateTime
-                        Dim ISDStderformance_Date As DateTime
+                        Dim AvailabilityPerformance_Date As DateTime
                         Dim CpuPerformance_Date As DateTime
                         Dim MemoryPerformance_Date As DateTime
                         Dim VirtualMemoryPerformance_Date As DateTime
                         Dim StoragePerfData_Date As DateTime
                         Dim ProcessPerfData_Date As DateTime
                         Dim ServicePerfData_Date As DateTime
-                        Dim NetworkpPerformance_Date As DateTime
+                        Dim NetworkInterfacePerformance_Date As DateTime
                         Dim MonitorPerformance_Date As DateTime
                         Dim SrcDstData_Date As DateTime
                         Dim SrcDstForensicsData_Date As DateTime
@@ -73,12 +73,12 @@ Module Module1
                         Console.WriteLine("Checking database tables.")
                         Console.WriteLine("")
 
-                        ISDStderformance_Date = getFirstAvailabilityData_Date()
+                        AvailabilityPerformance_Date = getFirstAvailabilityData_Date()
                         ' Nothing for a DateTime is its default value, 1/1/0001. This check treats
                         ' that value as "no data", so the table reports 0 days here and is skipped
                         ' in the delete phase.
-                        If ISDStderformance_Date <> Nothing Then
-                            Console.WriteLine("Availability Performance Data in database : " & DateDiff(DateInterval.Day, ISDStderformance_Date, CurrentDate))
+                        If AvailabilityPerformance_Date <> Nothing Then
+                            Console.WriteLine("Availability Performance Data in database : " & DateDiff(DateInterval.Day, AvailabilityPerformance_Date, CurrentDate))
                         Else
                             Console.WriteLine("Availability Performance Data in database : 0")
                         End If
@@ -125,9 +125,9 @@ Module Module1
                             Console.WriteLine("Service Performance Data in database : 0")
                         End If
 
-                        NetworkpPerformance_Date = getFirstNetworkInterfacePerfData_Date()
-                        If NetworkpPerformance_Date <> Nothing Then
-                            Console.WriteLine("Network Interface Performance Data in database : " & DateDiff(DateInterval.Day, NetworkpPerformance_Date, CurrentDate))
+                        NetworkInterfacePerformance_Date = getFirstNetworkInterfacePerfData_Date()
+                        If NetworkInterfacePerformance_Date <> Nothing Then
+                            Console.WriteLine("Network Interface Performance Data in database : " & DateDiff(DateInterval.Day, NetworkInterfacePerformance_Date, CurrentDate))
                         Else
                             Console.WriteLine("Network Interface Performance Data in database : 0")
                         End If
@@ -195,7 +195,7 @@ Module Module1
                         Dim days As Integer
                         ' This uses the date read before the prompt. A table that was empty then
                         ' is not cleaned, even if data has arrived since.
-                        If ISDStderformance_Date <> Nothing Then
+                        If AvailabilityPerformance_Date <> Nothing Then
                             ' The outer test is the same as the loop's exit condition. Its only
                             ' added effect is the "No data for retention" message, which this
                             ' table alone prints.
@@ -209,22 +209,22 @@ Module Module1
                                 ' need about 5 passes.
                                 Do Until DateDiff(DateInterval.Day, getFirstAvailabilityData_Date, CurrentDate) <= RetentionDays
                                     Dim deleted As Task(Of Integer)
-                                    ISDStderformance_Date = getFirstAvailabilityData_Date()
-                                    If ISDStderformance_Date = Nothing Then Exit Do
+                                    AvailabilityPerformance_Date = getFirstAvailabilityData_Date()
+                                    If AvailabilityPerformance_Date = Nothing Then Exit Do
                                     ' A new stopwatch is started for each slice, so the time
                                     ' printed covers one delete call, not the whole table.
                                     swb = Stopwatch.StartNew
-                                    days = DateDiff(DateInterval.Day, ISDStderformance_Date, CurrentDate)
+                                    days = DateDiff(DateInterval.Day, AvailabilityPerformance_Date, CurrentDate)
                                     ' This table is cleared one day at a time, starting at its
                                     ' oldest record. Availability, CPU, memory, virtual memory and
                                     ' service data use day slices; the other tables use one-hour
                                     ' slices.
-                                    deleted = DeleteAvailabilityData_ByDatetime(ISDStderformance_Date, ISDStderformance_Date.AddDays(1))
+                                    deleted = DeleteAvailabilityData_ByDatetime(AvailabilityPerformance_Date, AvailabilityPerformance_Date.AddDays(1))
                                     swb.Stop()
                                     ' The figure labelled "left" is the age in days of the slice
                                     ' just deleted, taken before the delete. It is not a count of
                                     ' days remaining.
-                                    Console.WriteLine("Deleted availability : " & days & " left. took " & swb.Elapsed.TotalSeconds & " Deleted Rows " & CInt(deleted.GetAwaiter().GetResult()))
+                                    Console.WriteLine("Deleted availability : " & days & " left. took " & swb.Elapsed.TotalSeconds & " Deleted Rows " & deleted.GetAwaiter().GetResult())
 
                                 Loop
                             Else
@@ -261,7 +261,7 @@ Module Module1
                                     days = DateDiff(DateInterval.Day, MemoryPerformance_Date, CurrentDate)
                                     deleted = DeleteMemoryData_ByDatetime(MemoryPerformance_Date, MemoryPerformance_Date.AddDays(1))
                                     swb.Stop()
-                                    Console.WriteLine("Deleted memperf : " & days & " left. took " & swb.Elapsed.TotalSeconds & " Deleted Rows " & CInt(deleted.GetAwaiter().GetResult()))
+                                    Console.WriteLine("Deleted memperf : " & days & " left. took " & swb.Elapsed.TotalSeconds & " Deleted Rows " & deleted.GetAwaiter().GetResult())
 
                                 Loop
                             End If
@@ -322,7 +322,7 @@ Module Module1
                                     ' again.
                                     deleted = DeleteProcessPerfData_ByDatetime(ProcessPerfData_Date, ProcessPerfData_Date.AddHours(1))
                                     swb.Stop()
-                                    Console.WriteLine("Deleted processperf : " & days & " left. took " & swb.Elapsed.TotalSeconds & " Deleted Rows " & CInt(deleted.GetAwaiter().GetResult()))
+                                    Console.WriteLine("Deleted processperf : " & days & " left. took " & swb.Elapsed.TotalSeconds & " Deleted Rows " & deleted.GetAwaiter().GetResult())
                                 Loop
                             End If
                         End If
@@ -344,17 +344,17 @@ Module Module1
                         End If
 
                         Console.WriteLine("Network Interface Performance Retention")
-                        If NetworkpPerformance_Date <> Nothing Then
+                        If NetworkInterfacePerformance_Date <> Nothing Then
                             If DateDiff(DateInterval.Day, getFirstNetworkInterfacePerfData_Date, CurrentDate) > RetentionDays Then
                                 Do Until DateDiff(DateInterval.Day, getFirstNetworkInterfacePerfData_Date, CurrentDate) <= RetentionDays
-                                    NetworkpPerformance_Date = getFirstNetworkInterfacePerfData_Date()
-                                    If NetworkpPerformance_Date = Nothing Then Exit Do
+                                    NetworkInterfacePerformance_Date = getFirstNetworkInterfacePerfData_Date()
+                                    If NetworkInterfacePerformance_Date = Nothing Then Exit Do
                                     swb = Stopwatch.StartNew
-                                    days = DateDiff(DateInterval.Day, NetworkpPerformance_Date, CurrentDate)
+                                    days = DateDiff(DateInterval.Day, NetworkInterfacePerformance_Date, CurrentDate)
                                     Dim deleted As Integer = 0
-                                    Console.Write("Deleting from " & NetworkpPerformance_Date & " to " & NetworkpPerformance_Date.AddHours(1) & " ")
+                                    Console.Write("Deleting from " & NetworkInterfacePerformance_Date & " to " & NetworkInterfacePerformance_Date.AddHours(1) & " ")
 
-                                    deleted = DeleteNetworkInterfacePerfData_ByDatetime(NetworkpPerformance_Date, NetworkpPerformance_Date.AddHours(1))
+                                    deleted = DeleteNetworkInterfacePerfData_ByDatetime(NetworkInterfacePerformance_Date, NetworkInterfacePerformance_Date.AddHours(1))
                                     swb.Stop()
                                     Console.WriteLine("Deleted snmpinterfacetraffic : " & days & " left. took " & swb.Elapsed.TotalSeconds & " Deleted Rows " & deleted)
                                 Loop
@@ -393,7 +393,7 @@ Module Module1
 
                                     deleted = DeleteEventsData_ByDatetime(EventsData_Date, EventsData_Date.AddHours(1))
                                     swb.Stop()
-                                    Console.WriteLine("Deleted Events Data : " & days & " left. took " & swb.Elapsed.TotalSeconds & " Deleted Rows " & CInt(deleted.GetAwaiter().GetResult()))
+                                    Console.WriteLine("Deleted Events Data : " & days & " left. took " & swb.Elapsed.TotalSeconds & " Deleted Rows " & deleted.GetAwaiter().GetResult())
 
                                 Loop
                             End If
@@ -467,7 +467,7 @@ Module Module1
     Public Function selectRetentionPeriod() As Boolean
         Try
             Dim r As String
-            Dim retret As Boolean
+            Dim accepted As Boolean
             Console.Write("Select retention period, current is period " & RetentionDays & " days. : ")
             r = Console.ReadLine()
             ' A null means the input stream has ended, so no entry can come and the run ends
@@ -484,15 +484,15 @@ Module Module1
                 ' throw, and the Catch turns that into False, so the prompt is shown again.
                 If CInt(r) >= 30 Then
                     RetentionDays = CInt(r)
-                    retret = True
+                    accepted = True
                 Else
-                    retret = False
+                    accepted = False
                 End If
             Else
-                retret = False
+                accepted = False
             End If
 
-            Return retret
+            Return accepted
         Catch ex As Exception
             Return False
         End Try
