@@ -117,8 +117,7 @@ Public Class ChartCacheConfCollection
     Public ReadOnly Property Count() As Integer _
            Implements System.Collections.ICollection.Count
         Get
-            Dim c As Int32 = ChartCacheArray.Count
-            Return c
+            Return ChartCacheArray.Count
         End Get
     End Property
 
@@ -220,7 +219,6 @@ Public Class ChartCacheConfCollection
     ''' nor rejects an empty ID.
     ''' </summary>
     Public Function Find(ByVal ChartCacheID As String) As Integer
-        Dim conf As ChartCacheConf = New ChartCacheConf
         For i As Int64 = 0 To ChartCacheArray.Count - 1
             If DirectCast(ChartCacheArray.Item(i), ChartCacheConf).ChartCacheID = ChartCacheID Then
                 Find = i
@@ -235,7 +233,6 @@ Public Class ChartCacheConfCollection
     ''' </summary>
     Public Function Contains(ByVal ChartCacheID As String) As Boolean
         Try
-            Dim conf As ChartCacheConf = New ChartCacheConf
             For i As Int64 = 0 To ChartCacheArray.Count - 1
                 If DirectCast(ChartCacheArray.Item(i), ChartCacheConf).ChartCacheID = ChartCacheID Then
                     Return True

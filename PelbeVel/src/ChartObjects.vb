@@ -453,7 +453,6 @@ End Class
     ''' when the collection is empty, or on any exception.
     ''' </summary>
     Function Find(ByVal ReportToken As String) As Integer
-        Dim D As New ReportData
         Try
             Dim i As Long
             For i = 0 To ReportArray.Count - 1

@@ -38,7 +38,7 @@ Public Class EventActionCollection
             Dim pos As Integer
             pos = Find(EventTag)
             If pos <> -1 Then
-                Return CType(EventArray.Item(pos).EventEnabled, Boolean)
+                Return EventArray.Item(pos).EventEnabled
             End If
         End Get
         Set(ByVal value As Boolean)
@@ -121,7 +121,7 @@ Public Class EventActionCollection
     ''' AlertID. For example, 3 entries give a 5 x 3 array. An empty list returns Nothing.
     ''' </summary>
     Public Function getList() As System.Array
-        Dim returnArray(,) As String = New String((1 - 1), (1 - 1)) {}
+        Dim returnArray(,) As String = New String(0, 0) {}
 
         If EventArray.Count > 0 Then
             ReDim returnArray(4, EventArray.Count - 1)
@@ -130,9 +130,9 @@ Public Class EventActionCollection
                 returnArray(0, i) = CStr(EventArray.Item(i).logmessagename)
                 'code1
                 If EventArray.Item(i).EventEnabled = True Then
-                    returnArray(1, i) = CStr(1)
+                    returnArray(1, i) = "1"
                 Else
-                    returnArray(1, i) = CStr(0)
+                    returnArray(1, i) = "0"
                 End If
                 'code2
                 returnArray(2, i) = CStr(EventArray.Item(i).eventcounts)
@@ -164,11 +164,10 @@ Public Class EventActionCollection
     ''' Returns the index of the first matching LogMessageName, or -1 when absent.
     ''' </summary>
     Public Function Find(ByVal Logmessage As String) As Integer
-        Dim tmpactionevent As New mLogMessageEventAction
-        For i As Long = CLng(0) To EventArray.Count - 1
+        For i As Long = 0 To EventArray.Count - 1
 
-            If (CType(EventArray.Item(CInt(i)), mLogMessageEventAction).LogMessageName = Logmessage) Then
-                Return CInt(i)
+            If (CType(EventArray.Item(i), mLogMessageEventAction).LogMessageName = Logmessage) Then
+                Return i
             End If
 
         Next
@@ -180,21 +179,21 @@ Public Class EventActionCollection
     ''' ignored. The result is the action's index, not the prefix's index.
     ''' </summary>
     Public Function FindAlertID(ByVal AlertID As String) As Integer
-        Dim tmpactionevent As New mLogMessageEventAction
-        For i As Long = CLng(0) To EventArray.Count - 1
+        Dim tmpactionevent As mLogMessageEventAction
+        For i As Long = 0 To EventArray.Count - 1
 
-            tmpactionevent = CType(EventArray.Item(CInt(i)), mLogMessageEventAction)
+            tmpactionevent = CType(EventArray.Item(i), mLogMessageEventAction)
             If tmpactionevent.PrefixArray.Count > 0 Then
 
 
                 For y As Integer = 0 To tmpactionevent.PrefixArray.Count - 1
                     If tmpactionevent.PrefixArray.Item(y).alertid = AlertID Then
-                        Return CInt(i)
+                        Return i
                     End If
                 Next
             Else
                 If tmpactionevent.AlertID = AlertID Then
-                    Return CInt(i)
+                    Return i
                 End If
             End If
         Next

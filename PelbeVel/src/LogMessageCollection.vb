@@ -88,13 +88,12 @@ Imports System.Collections
     Public Function GetLogMessagesByDeviceType(ByVal devicetype As String) As Object
         Dim tmplogmessage As logMessagesClass
         Try
-            Dim v(1, 0) As String
             Dim sortedlist As New SortedList
             For idx As Integer = 0 To LogMessageArray.Count - 1
                 If InStr(CType(LogMessageArray.Item(idx).message, String), devicetype) Then
                     tmplogmessage = New logMessagesClass
-                    tmplogmessage.message = CType(LogMessageArray.Item(idx).message, String)
-                    tmplogmessage.shortdescription = CType(LogMessageArray.Item(idx).shortdescription, String)
+                    tmplogmessage.message = LogMessageArray.Item(idx).message
+                    tmplogmessage.shortdescription = LogMessageArray.Item(idx).shortdescription
                     sortedlist.Add(LogMessageArray.Item(idx).message, tmplogmessage)
                 End If
             Next
@@ -109,11 +108,10 @@ Imports System.Collections
     ''' Returns the index of the first entry whose message matches, or -1 when absent.
     ''' </summary>
     Public Function Find(ByVal Logmessage As String) As Integer
-        Dim tmplogmessage As New logMessagesClass
-        For i As Long = CLng(0) To LogMessageArray.Count - 1
+        For i As Long = 0 To LogMessageArray.Count - 1
 
-            If (CType(LogMessageArray.Item(CInt(i)), logMessagesClass).message = Logmessage) Then
-                Return CInt(i)
+            If (CType(LogMessageArray.Item(i), logMessagesClass).message = Logmessage) Then
+                Return i
             End If
 
         Next

@@ -197,7 +197,6 @@ End Class
     End Function
 
     Function Find(ByVal Device As String) As Integer
-        Dim D As New AlertViewSettings
         Dim i As Long
         For i = 0 To AlertViewArray.Count - 1
             If CType(AlertViewArray.Item(i), AlertViewSettings).ID = Device Then

@@ -19,7 +19,7 @@ Imports System.Collections
             If Not PrefixArray.ContainsKey(Filter.Prefix) Then
                 PrefixArray.Add(Filter.Prefix, Filter)
             End If
-            Return CInt(PrefixArray.Count)
+            Return PrefixArray.Count
         Catch ex As Exception
 
         End Try
@@ -39,7 +39,7 @@ Imports System.Collections
                 PrefixArray.Add(Key, Filter)
             End If
 
-            Return CInt(PrefixArray.Count)
+            Return PrefixArray.Count
         Catch ex As Exception
 
         End Try
@@ -78,9 +78,7 @@ Imports System.Collections
 
     ReadOnly Property Count() As Integer Implements System.Collections.ICollection.Count
         Get
-            Dim cnt As Integer
-            cnt = PrefixArray.Count
-            Return cnt
+            Return PrefixArray.Count
         End Get
     End Property
 

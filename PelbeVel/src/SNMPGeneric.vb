@@ -211,8 +211,7 @@ End Class
     End Sub
     Public ReadOnly Property Count() As Integer Implements ICollection.Count
         Get
-            Dim c As Integer = SNMPWalkArray.Count
-            Return c
+            Return SNMPWalkArray.Count
         End Get
     End Property
     ''' <summary>
@@ -807,8 +806,7 @@ Public Class ScheduleSettingsCollection
     End Sub
     Public ReadOnly Property Count() As Integer Implements ICollection.Count
         Get
-            Dim c As Integer = ScheduleArray.Count
-            Return c
+            Return ScheduleArray.Count
         End Get
     End Property
     ''' <summary>
@@ -945,7 +943,6 @@ Public Class ScheduleSettingsCollection
     ''' </summary>
     Public Function Find(ByVal ScheduleID As String) As Integer
         'Used to find and return a collection, based on Schedule ID
-        Dim t As New ScheduleSettings
         Dim i As Int64
         For i = 0 To ScheduleArray.Count - 1
             If CType(ScheduleArray(i), ScheduleSettings).ScheduleSettingsID.ToString = ScheduleID Then

@@ -190,8 +190,7 @@ Public Class SNMPMonitorCollection
     Public ReadOnly Property Count() As Integer _
            Implements System.Collections.ICollection.Count
         Get
-            Dim c As Int32 = SNMPMonitorArray.Count
-            Return c
+            Return SNMPMonitorArray.Count
         End Get
     End Property
 
@@ -337,7 +336,6 @@ Public Class SNMPMonitorCollection
     ''' Index of the first monitor with this ID, or -1 when none matches.
     ''' </summary>
     Public Function Find(ByVal MonitorID As Int64) As Integer
-        Dim conf As SNMPMonitorConfiguration = New SNMPMonitorConfiguration
         For i As Int64 = 0 To SNMPMonitorArray.Count - 1
             If DirectCast(SNMPMonitorArray.Item(i), SNMPMonitorConfiguration) _
                     .MonitorID = MonitorID Then
@@ -351,7 +349,6 @@ Public Class SNMPMonitorCollection
     ''' Index of the first monitor with this unique ID, or -1 when none matches.
     ''' </summary>
     Public Function Find(ByVal UniqueMonitorID As String) As Integer
-        Dim conf As SNMPMonitorConfiguration = New SNMPMonitorConfiguration
         For i As Int64 = 0 To SNMPMonitorArray.Count - 1
             If DirectCast(SNMPMonitorArray.Item(i), SNMPMonitorConfiguration) _
                     .MonitorUniqueID = UniqueMonitorID Then
@@ -533,7 +530,6 @@ Public Class SnmpMonitorList
 
 
     Public Function Find(ByVal MonitorID As Int64) As Integer
-        Dim conf As SNMPMonitorConfiguration = New SNMPMonitorConfiguration
         For i As Int64 = 0 To SNMPMonitorArray.Count - 1
             If SNMPMonitorArray.Item(i).MonitorID = MonitorID Then
                 Find = i
@@ -543,7 +539,6 @@ Public Class SnmpMonitorList
         Find = -1
     End Function
     Public Function Find(ByVal UniqueMonitorID As String) As Integer
-        Dim conf As SNMPMonitorConfiguration = New SNMPMonitorConfiguration
         For i As Int64 = 0 To SNMPMonitorArray.Count - 1
             If SNMPMonitorArray.Item(i).MonitorUniqueID = UniqueMonitorID Then
                 Find = i

@@ -279,7 +279,7 @@
             Next
         End Set
     End Property
-    Public Property CtrlADmihnNvgen(ByVal CtrlIndex As Integer) As Boolean
+    Public Property CtrlAdminNvgen(ByVal CtrlIndex As Integer) As Boolean
         Get
             Dim Record As Integer
             Dim Rec As SNMP_rttMonCtrlAdminTable
@@ -397,11 +397,9 @@
     ''' </summary>
     Public Function Find(ByVal MonIndex As Integer) As Integer
 
-        Dim Event1 As New SNMP_rttMonCtrlAdminTable
-
         For index As Long = 0 To EventArray.Count - 1
-            If CType(EventArray(CInt(index)), SNMP_rttMonCtrlAdminTable).rttMonCtrlAdminIndex = MonIndex Then
-                Return CInt(index)
+            If CType(EventArray(index), SNMP_rttMonCtrlAdminTable).rttMonCtrlAdminIndex = MonIndex Then
+                Return index
             End If
         Next
         Return -1

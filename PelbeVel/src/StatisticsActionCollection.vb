@@ -74,7 +74,7 @@ Imports System.Collections
     ''' array holding Nothing, not Nothing itself.
     ''' </summary>
     Public Function getList() As System.Array
-        Dim returnArray(,) As String = New String((1 - 1), (1 - 1)) {}
+        Dim returnArray(,) As String = New String(0, 0) {}
         If EventArray.Count > 0 Then
             ReDim returnArray(4, EventArray.Count - 1)
             For i As Long = 0 To EventArray.Count - 1
@@ -82,9 +82,9 @@ Imports System.Collections
                 returnArray(0, i) = CStr(EventArray.Item(i).logmessagename)
                 'code1
                 If EventArray.Item(i).EventEnabled = True Then
-                    returnArray(1, i) = CStr(1)
+                    returnArray(1, i) = "1"
                 Else
-                    returnArray(1, i) = CStr(0)
+                    returnArray(1, i) = "0"
                 End If
                 'code2
                 returnArray(2, i) = CStr(EventArray.Item(i).eventcounts)
@@ -94,7 +94,7 @@ Imports System.Collections
                 returnArray(4, i) = CStr(EventArray.Item(i).alertid)
             Next
         Else
-            ReDim returnArray(0 To 0, 0 To 0)
+            ReDim returnArray(0, 0)
         End If
 
         Return returnArray

@@ -107,7 +107,6 @@ Imports RedfishApiStandardClasses
     End Function
     'function finds the device index number with an IP address string
     Public Function Find(ByVal Device As String) As Integer
-        Dim dtype As New DeviceSettings
         Dim i As Long
 
         For i = 0 To DeviceSettingsArray.Count - 1

@@ -159,7 +159,6 @@ Public Class DashBoardCollection
     Public Function Find(ByVal ID As String) As FindReturnStatus
         Try
 
-            Dim dtype As New DashBoardPanelObject
             Dim TempFind As New FindReturnStatus
             Dim i As Long
 
@@ -266,7 +265,6 @@ End Class
     End Function
     'function finds the device type index number with a string
     Public Function Find(ByVal DeviceType As String) As Integer
-        Dim dtype As New mDeviceTypes
         Dim i As Long
 
         For i = 0 To ChartCacheArray.Count - 1

@@ -90,21 +90,21 @@ Imports System.Collections
     ''' gives a 1 x 1 array holding Nothing.
     ''' </summary>
     Public Function getList() As System.Array
-        Dim returnArray(,) As String = New String((1 - 1), (1 - 1)) {}
+        Dim returnArray(,) As String = New String(0, 0) {}
         If DeviceTypeArray.Count > 0 Then
-            ReDim returnArray(CInt(2), DeviceTypeArray.Count - 1)
+            ReDim returnArray(2, DeviceTypeArray.Count - 1)
             For i As Long = 0 To DeviceTypeArray.Count - 1
                 'code0
-                returnArray(0, i) = CStr(DeviceTypeArray.Item(CInt(i)).devicetype)
+                returnArray(0, i) = CStr(DeviceTypeArray.Item(i).devicetype)
                 'code1
-                returnArray(1, i) = CStr(DeviceTypeArray.Item(CInt(i)).description)
+                returnArray(1, i) = CStr(DeviceTypeArray.Item(i).description)
                 'code2
-                returnArray(2, i) = CStr(DeviceTypeArray.Item(CInt(i)).configurationfile)
+                returnArray(2, i) = CStr(DeviceTypeArray.Item(i).configurationfile)
 
 
             Next
         Else
-            ReDim returnArray(0 To 0, 0 To 0)
+            ReDim returnArray(0, 0)
         End If
 
         Return returnArray
@@ -115,11 +115,10 @@ Imports System.Collections
     ''' </summary>
     Public Function Find(ByVal DeviceType As String) As Integer
         'Find the Device Type Name based on Devicetype Name
-        Dim tmpdevicetype As New mDeviceTypes
-        For i As Long = CLng(0) To DeviceTypeArray.Count - 1
+        For i As Long = 0 To DeviceTypeArray.Count - 1
 
-            If (CType(DeviceTypeArray.Item(CInt(i)), mDeviceTypes).DeviceType = DeviceType) Then
-                Return CInt(i)
+            If (CType(DeviceTypeArray.Item(i), mDeviceTypes).DeviceType = DeviceType) Then
+                Return i
             End If
 
         Next

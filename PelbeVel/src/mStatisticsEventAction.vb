@@ -93,7 +93,7 @@ Imports System.Collections
                     ' This is the index of the matching filter in EventFilterArray, and the first
                     ' enabled match wins.
                     tmppolicyresponse.FilterEvent = i
-                    tmppolicyresponse.FilterDescription = CType(EventFilterArray.Item(i).FilterName, String)
+                    tmppolicyresponse.FilterDescription = EventFilterArray.Item(i).FilterName
 
                     'we are returning true
                     mEventCount = 0

@@ -1729,7 +1729,6 @@ Public Module mdSyslogFunctions
     End Function
     Public Function DateTimeToUtc(ByVal utcdatetime As Date, Optional LocalDatabaseType As DatabaseType = DatabaseType.MSSQL) As Int64
         If LocalDatabaseType = DatabaseType.MYSQL Then
-            Dim tempZone = TimeZone.CurrentTimeZone
             utcdatetime = utcdatetime.ToUniversalTime
         End If
 
