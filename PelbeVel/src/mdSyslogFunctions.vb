@@ -1978,9 +1978,9 @@ Public Module mdSyslogFunctions
             Array.Copy(temp, 0, hash, 15, 16)
             AES.Key = hash
             AES.Mode = CipherMode.ECB
-            Dim DESEncrypter As ICryptoTransform = AES.CreateEncryptor
+            Dim AESEncrypter As ICryptoTransform = AES.CreateEncryptor
             Dim Buffer As Byte() = Encoding.UTF8.GetBytes(input)
-            AES_Encrypt = Convert.ToBase64String(DESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            AES_Encrypt = Convert.ToBase64String(AESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
         Catch
             Return Nothing
         End Try
@@ -1996,9 +1996,9 @@ Public Module mdSyslogFunctions
             Array.Copy(temp, 0, hash, 15, 16)
             AES.Key = hash
             AES.Mode = Security.Cryptography.CipherMode.ECB
-            Dim DESDecrypter As System.Security.Cryptography.ICryptoTransform = AES.CreateDecryptor
+            Dim AESDecrypter As System.Security.Cryptography.ICryptoTransform = AES.CreateDecryptor
             Dim Buffer As Byte() = Convert.FromBase64String(input)
-            AES_Decrypt = System.Text.Encoding.UTF8.GetString(DESDecrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            AES_Decrypt = System.Text.Encoding.UTF8.GetString(AESDecrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
         Catch
             Return Nothing
         End Try
